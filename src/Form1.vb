@@ -44,8 +44,8 @@ Public Class Form1
         Dim sUsername As String = UsernameEdit.Text
         Dim sPasswd As String = PasswdEdit.Text
         ' The trailing comma lets the search keys follow straight after.
-        stCredentials = "'username': '" & sUsername & "', " & _
-                        "'password': '" & sPasswd & "',"
+        stCredentials = "'username': " & Newtonsoft.Json.JsonConvert.ToString(sUsername, "'"c) & ", " & _
+                        "'password': " & Newtonsoft.Json.JsonConvert.ToString(sPasswd, "'"c) & ","
 
         sReq = "{" & stCredentials & _
                         "'spec_products': 'PF_00'," & _
