@@ -19,8 +19,7 @@ Public Class Form1
         Dim res As IntPtr = ZAJsonRequestW(request)
         ' The returned pointer is read as a null-terminated UTF-16 string and is not freed here. A
         ' zero pointer gives Nothing.
-        Dim str As String = Marshal.PtrToStringUni(res)
-        Return str
+        Return Marshal.PtrToStringUni(res)
     End Function
 
     ''' <summary>
